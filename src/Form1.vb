@@ -75,8 +75,9 @@ Public Class Form1
         InicioComponentes()
 
         ' The form is only a holder. Readings are buffered in the hidden texto_aux, and the user
-        ' works through the tray icon menu.
-        Me.Visible = False
+        ' works through the tray icon menu. The hide waits until the form is shown, for the show
+        ' that runs this Load makes the form visible once Load returns.
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Hide))
         Dim leido As String = "" 'variable para guardar las opciones leidas del fichero .ini
         Try
 
@@ -349,7 +350,9 @@ Public Class Form1
     ''' </summary>
     Private Sub EscribirAux(ByVal texto As String)
         Try
-            Me.texto_aux.AppendText(texto)
+            ' Each CR of the reader ends a line, given as LF: Mono's RichTextBox takes no lone CR
+            ' as a line break.
+            Me.texto_aux.AppendText(texto.Replace(vbCr, vbLf))
             Call extrae_rs232()
         Catch ex As Exception
 
