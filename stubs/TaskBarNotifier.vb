@@ -61,7 +61,11 @@ Public Class TaskBarNotifier
         tiempoOcultar = timeToHide
         CambiaEstado(Estados.Apareciendo)
         Coloca(0)
+        ' Mono's Form.Show gives the form the focus, whatever ShowWithoutActivation says: it goes
+        ' back to the control that had it.
+        Dim foco As Control = If(ActiveForm Is Nothing, Nothing, ActiveForm.ActiveControl)
         MyBase.Show()
+        If foco IsNot Nothing Then foco.Focus()
         reloj.Start()
         Invalidate()
     End Sub

@@ -84,7 +84,7 @@ Public MustInherit Class Prueba
         Do Until p.BytesToRead = texto.Length
             Threading.Thread.Sleep(10)
         Loop
-        GetType(IO.Ports.SerialPort).GetMethod("OnDataReceived", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p, New Object() {Nothing})
+        GetType(IO.Ports.SerialPort).GetMethod("OnDataReceived", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(IO.Ports.SerialDataReceivedEventArgs)}, Nothing).Invoke(p, New Object() {Nothing})
         Bombea(300)
     End Sub
 End Class
