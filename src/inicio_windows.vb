@@ -10,7 +10,7 @@ Module inicio_windows
     Public Sub start_Up(ByVal activar As Boolean)
         Using clave As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(ClaveRun)
             If activar Then
-                clave.SetValue(My.Application.Info.AssemblyName, """" & Application.ExecutablePath & """")
+                clave.SetValue(My.Application.Info.AssemblyName, """" & Reflection.Assembly.GetExecutingAssembly().Location & """")
             Else
                 clave.DeleteValue(My.Application.Info.AssemblyName, False)
             End If
