@@ -75,9 +75,10 @@ Public Class Form1
         InicioComponentes()
 
         ' The form is only a holder. Readings are buffered in the hidden texto_aux, and the user
-        ' works through the tray icon menu. The hide waits until the form is shown, for the show
-        ' that runs this Load makes the form visible once Load returns.
-        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Hide))
+        ' works through the tray icon menu. The hide waits until the form is activated: the show
+        ' that runs this Load makes the form visible once Load returns, and a window manager maps
+        ' it only later.
+        AddHandler Me.Activated, Sub() Me.Hide()
         Dim leido As String = "" 'variable para guardar las opciones leidas del fichero .ini
         Try
 

@@ -22,7 +22,10 @@ Public MustInherit Class Prueba
             f.Dispose()
         Next
         IO.File.Delete(Ini)
-        If socat IsNot Nothing Then socat.Kill()
+        If socat IsNot Nothing Then
+            socat.Kill()
+            IO.Directory.Delete(Carpeta, True)
+        End If
         Environment.SetEnvironmentVariable("USBCLASS_DEVICES", Nothing)
     End Sub
 
@@ -34,9 +37,11 @@ Public MustInherit Class Prueba
         Loop Until Now > fin
     End Sub
 
+    ''' <summary>Form1 started as Application.Run starts it: shown, then activated.</summary>
     Protected Shared Function NuevoForm1() As Form1
         Dim f As New Form1
         f.Show()
+        f.Activate()
         Bombea(300)
         Return f
     End Function
