@@ -18,7 +18,6 @@ Public Class TaskBarNotifier
     Public ReShowOnMouseOver As Boolean = False
 
     Private Enum Estados
-        Oculto
         Apareciendo
         Visible
         Desapareciendo
@@ -26,7 +25,7 @@ Public Class TaskBarNotifier
 
     Private titulo As String = ""
     Private contenido As String = ""
-    Private estado As Estados = Estados.Oculto
+    Private estado As Estados
     Private inicioFase As Date
     Private tiempoMostrar, tiempoQuedar, tiempoOcultar As Integer
     Private ratonEncima As Boolean
@@ -103,7 +102,6 @@ Public Class TaskBarNotifier
                     CambiaEstado(Estados.Visible)
                 ElseIf transcurrido >= tiempoOcultar Then
                     reloj.Stop()
-                    estado = Estados.Oculto
                     Hide()
                 Else
                     Coloca(1 - transcurrido / Math.Max(1, tiempoOcultar))
