@@ -109,6 +109,12 @@ Public Class TaskBarNotifier
         End Select
     End Sub
 
+    ''' <summary>The timer goes with the popup, for a popup that is closed never hides.</summary>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then reloj.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
         Using pincelTitulo As New SolidBrush(If(ratonEncima, HoverTitleColor, NormalTitleColor)), pincelTexto As New SolidBrush(NormalContentColor)
