@@ -28,6 +28,8 @@ Public Class Form1
     Private WithEvents Notificacionmemoria As TaskBarNotifier
     Private WithEvents Notificacionincompatible As TaskBarNotifier
     Private conectado As Boolean = False 'Controla si estaba conectado el en periodo anterior
+    ' Vuelve a intentar la conexion cuando el puerto no abre.
+    Private WithEvents reintento As New Timer With {.Interval = 1000}
     Dim ItemLogo As ToolStripLogo
 
     ''' <summary>
@@ -112,11 +114,19 @@ Public Class Form1
                 TInicioAutomatico.Checked = False
             End If
 
+            ' A missing key keeps the designer's default, checked.
+            leido = INIRead(My.Application.Info.DirectoryPath & "\settings.ini", "General", "enviar_datos", "true")
+            If leido = "true" Then
+                EnviarDatosMenuItem.Checked = True
+            Else
+                EnviarDatosMenuItem.Checked = False
+            End If
+
             ' This option is hidden in the designer and always starts unchecked.
             TSBusquedaAutomatica.Checked = False
 
         Catch ex As Exception
-            MsgBox("Error in settings.ini", Err.Description)
+            MsgBox("Error in settings.ini" & vbCrLf & Err.Description)
         End Try
 
         NotificacionConectado = New TaskBarNotifier
@@ -198,9 +208,9 @@ Public Class Form1
                         'nuevo icono
                         Me.NotifyIcon2.Icon = GetEmbeddedIcon("Datatransfer2.Icon3.ico")
                         If Not abre_puerto() Then
-                            ' Retries by calling itself. Each call queries the device again, so
-                            ' unplugging the reader ends the retries through the Else branch.
-                            USBIntentaconectar()
+                            ' Retries a second later through reintento. Each try queries the device
+                            ' again, so unplugging the reader ends the retries through the Else branch.
+                            reintento.Start()
                             Exit Function
                         Else
                             'nuevo icono
@@ -231,6 +241,11 @@ Public Class Form1
             MsgBox("Error: " & ex.Message)
         End Try
     End Function
+
+    Private Sub reintento_Tick() Handles reintento.Tick
+        reintento.Stop()
+        USBIntentaconectar()
+    End Sub
 
     ''' <summary>
     ''' Both events run the same full check, because it decides from the current device list, not
@@ -384,8 +399,10 @@ Public Class Form1
                 Call escribe_grid_memoria_caballos(Me.texto_aux.Lines(i))
                 linea_grid = i + 1
             ElseIf Me.texto_aux.Lines(i).Length = 24 Then
-                Call escribe_grid_simple_hdx(Me.texto_aux.Lines(i))
+                ' Moved past first: readings that arrive while this writer waits are parsed from
+                ' the next line.
                 linea_grid = i + 1
+                Call escribe_grid_simple_hdx(Me.texto_aux.Lines(i))
             ElseIf Me.texto_aux.Lines(i).Length = 29 Then
                 Call escribe_grid_memoria_hdx(Me.texto_aux.Lines(i))
                 linea_grid = i + 1
@@ -455,7 +472,9 @@ Public Class Form1
         ' On the 30-character sample line, index 10 skips "0001*UFDXB", so the 15 characters taken
         ' are the numeric code.
         j = cadena.Substring(10, 15).Trim '14 caracteres de numero de microchip
-        System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter
+        If Me.EnviarDatosMenuItem.Checked Then
+            System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter
+        End If
 
     End Sub
     Private Sub escribe_grid_simple_caballos(ByVal cadena As String)
@@ -480,13 +499,15 @@ Public Class Form1
     Private Sub escribe_grid_memoria_hdx(ByVal cadena As String)
         Dim j As String = ""
         ' The notice needs both the "0001*" prefix and the notification option. The code is sent
-        ' either way.
+        ' either way, as long as sending is on.
         If cadena.StartsWith("0001*") And Me.TSNotificacion_chip.Checked Then
             Call notificacion_memoria()
         End If
 
         j = cadena.Substring(9, 15).Trim '14 caracteres de numero de microchip
-        System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter
+        If Me.EnviarDatosMenuItem.Checked Then
+            System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter
+        End If
 
     End Sub
 
@@ -499,7 +520,9 @@ Public Class Form1
         End If
         j = cadena.Substring(10, 23).Trim 'Con codigo de pais
 
-        If Not Me.TS23.Checked Then 'si no utiliza los 23 digitos
+        If Not Me.EnviarDatosMenuItem.Checked Then
+            ' el envio de datos esta desactivado
+        ElseIf Not Me.TS23.Checked Then 'si no utiliza los 23 digitos
             ' 8 + 15 = 23, so this keeps the last 15 characters of the 23-character code.
             j = j.Substring(8, 15) 'ultimos 15 digitos
             System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter

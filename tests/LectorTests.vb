@@ -15,6 +15,19 @@ Public Class LectorTests
     End Sub
 
     <Fact>
+    Public Sub UnPuertoQueNoAbreSeReintentaHastaQueAbra()
+        Enchufa("0100")
+        IO.File.Move(Carpeta & "/puerto", Carpeta & "/ocupado")
+        Using libera As New Threading.Timer(Sub() IO.File.Move(Carpeta & "/ocupado", Carpeta & "/puerto"), Nothing, 2000, -1)
+            Dim f As Form1 = NuevoForm1()
+            Assert.Null(Aviso("Conectado"))
+            Bombea(3000)
+            Assert.True(Puerto(f).IsOpen)
+            Assert.NotNull(Aviso("Conectado"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UnLectorDeOtraRevisionNoEsCompatible()
         Enchufa("0200")
         Dim f As Form1 = NuevoForm1()

@@ -55,13 +55,26 @@ Public Class LecturaTests
     End Sub
 
     <Fact>
-    Public Sub SinEnviarDatosSoloSeTecleanLasMemorias()
+    Public Sub SinEnviarDatosNoSeTecleaNada()
         Dim f As Form1 = Lector("")
         f.EnviarDatosMenuItem.PerformClick()
-        For Each linea In {Simple33, Hdx24, V8Fdx25, MemoriaV830}
+        For Each linea In {Simple33, Hdx24, V8Fdx25, Memoria38, MemoriaHdx29, MemoriaV830}
             Lee(f, linea & vbCrLf)
         Next
-        Assert.Equal({"999002013082003"}, Tecleado())
+        Assert.Empty(Tecleado())
+    End Sub
+
+    <Fact>
+    Public Sub UnaLecturaQueLlegaMientrasEsperaUnHdxSeTecleaUnaVez()
+        Dim f As Form1 = Lector("")
+        Dim reloj As New Timer With {.Interval = 300, .Enabled = True}
+        AddHandler reloj.Tick, Sub()
+                                   reloj.Dispose()
+                                   Lee(f, V8Fdx25 & vbCrLf)
+                               End Sub
+        Lee(f, Hdx24 & vbCrLf)
+        Lee(f, Simple33 & vbCrLf)
+        Assert.Equal({"941000012345678", "999002013082003", "985112000123456"}, Tecleado())
     End Sub
 
     <Fact>

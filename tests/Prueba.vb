@@ -9,7 +9,7 @@ Public MustInherit Class Prueba
     Implements IDisposable
 
     Protected ReadOnly Ini As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Form1).Assembly.Location), "settings.ini")
-    Private ReadOnly Carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "lector" & Guid.NewGuid.ToString("N"))
+    Protected ReadOnly Carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "lector" & Guid.NewGuid.ToString("N"))
     Private socat As Process
 
     Protected Sub New()
