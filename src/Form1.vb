@@ -131,7 +131,7 @@ Public Class Form1
 
         NotificacionConectado = New TaskBarNotifier
         NotificacionConectado.Name = "Conectado"
-        NotificacionConectado.SetBackgroundBitmap(New Bitmap(Me.[GetType](), "conectado.bmp"), Color.FromArgb(255, 0, 255))
+        NotificacionConectado.SetBackgroundBitmap(New Bitmap(Me.GetType(), "conectado.bmp"), Color.FromArgb(255, 0, 255))
         NotificacionConectado.TitleRectangle = New Rectangle(30, 15, 150, 20)
         NotificacionConectado.TextRectangle = New Rectangle(-30, 15, 150, 50)
         NotificacionConectado.NormalContentColor = Color.White
@@ -139,7 +139,7 @@ Public Class Form1
         NotificacionConectado.NormalTitleFont = New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Point)
         NotificacionDEsConectado = New TaskBarNotifier
         NotificacionDEsConectado.Name = "Desconectado"
-        NotificacionDEsConectado.SetBackgroundBitmap(New Bitmap(Me.[GetType](), "desconectado.bmp"), Color.FromArgb(255, 0, 255))
+        NotificacionDEsConectado.SetBackgroundBitmap(New Bitmap(Me.GetType(), "desconectado.bmp"), Color.FromArgb(255, 0, 255))
         NotificacionDEsConectado.TitleRectangle = New Rectangle(20, 15, 350, 20)
         NotificacionDEsConectado.TextRectangle = New Rectangle(20, 15, 350, 50)
         NotificacionDEsConectado.NormalContentColor = Color.White
@@ -147,16 +147,16 @@ Public Class Form1
         NotificacionDEsConectado.NormalTitleFont = New Font("Arial", 12, FontStyle.Bold, GraphicsUnit.Point)
         Notificacionconectando = New TaskBarNotifier
         Notificacionconectando.Name = "Conectando"
-        Notificacionconectando.SetBackgroundBitmap(New Bitmap(Me.[GetType](), "conectando.bmp"), Color.FromArgb(255, 0, 255))
+        Notificacionconectando.SetBackgroundBitmap(New Bitmap(Me.GetType(), "conectando.bmp"), Color.FromArgb(255, 0, 255))
         Notificacionmemoria = New TaskBarNotifier
         Notificacionmemoria.Name = "Memoria"
-        Notificacionmemoria.SetBackgroundBitmap(New Bitmap(Me.[GetType](), "chip.bmp"), Color.FromArgb(255, 0, 255))
+        Notificacionmemoria.SetBackgroundBitmap(New Bitmap(Me.GetType(), "chip.bmp"), Color.FromArgb(255, 0, 255))
         Notificacionmemoria.TitleRectangle = New Rectangle(0, 0, 250, 20)
         Notificacionmemoria.NormalTitleColor = Color.White
         Notificacionmemoria.NormalTitleFont = New Font("Arial", 9, FontStyle.Bold, GraphicsUnit.Point)
         Notificacionincompatible = New TaskBarNotifier
         Notificacionincompatible.Name = "Incompatible"
-        Notificacionincompatible.SetBackgroundBitmap(New Bitmap(Me.[GetType](), "incompatible.bmp"), Color.FromArgb(255, 0, 255))
+        Notificacionincompatible.SetBackgroundBitmap(New Bitmap(Me.GetType(), "incompatible.bmp"), Color.FromArgb(255, 0, 255))
         Notificacionincompatible.TitleRectangle = New Rectangle(17, 15, 250, 20)
         Notificacionincompatible.TextRectangle = New Rectangle(-55, 20, 250, 50)
         Notificacionincompatible.NormalContentColor = Color.White
@@ -164,7 +164,7 @@ Public Class Form1
         Notificacionincompatible.NormalTitleFont = New Font("Arial", 10, FontStyle.Bold, GraphicsUnit.Point)
         NotificacionchipLeido = New TaskBarNotifier
         NotificacionchipLeido.Name = "ChipLeido"
-        NotificacionchipLeido.SetBackgroundBitmap(New Bitmap(Me.[GetType](), "chip.bmp"), Color.FromArgb(255, 0, 255))
+        NotificacionchipLeido.SetBackgroundBitmap(New Bitmap(Me.GetType(), "chip.bmp"), Color.FromArgb(255, 0, 255))
         NotificacionchipLeido.TitleRectangle = New Rectangle(0, 0, 250, 20)
         NotificacionchipLeido.TextRectangle = New Rectangle(-30, 15, 250, 50)
         NotificacionchipLeido.NormalContentColor = Color.Black
