@@ -569,13 +569,10 @@ Public Class Form1
         End With
     End Sub
     Private Sub notificacion_memoria()
-        Dim p As String
         With Notificacionmemoria
             .KeepVisibleOnMouseOver = False
             .ReShowOnMouseOver = False
-            p = m.GetString("Memoria")
-
-            .Show(p, "", 80, 2000, 80)
+            .Show(m.GetString("Memoria"), "", 80, 2000, 80)
         End With
     End Sub
     Private Sub notificacion_conectando()
@@ -699,7 +696,6 @@ Public Class Form1
 
     Public Sub LeerPaginaWeb(ByVal chip As String)
         Try
-            Dim ipAddress As System.Net.IPAddress
             Dim url As String
             Dim idioma As String = m.GetString("idioma")
 
@@ -714,7 +710,6 @@ Public Class Form1
             Dim utf8 As New System.Text.UTF8Encoding()
 
             Dim returnText As String = ""
-            ipAddress = Nothing
 
 
             returnText = utf8.GetString(wr.DownloadData(url))
