@@ -418,25 +418,25 @@ Public Class Form1
 
     Private Sub escribe_grid_simple_hdx(ByVal cadena As String)
         If cadena.StartsWith("UHDX") Then
-            Dim j As String = ""
+            Dim chip As String = ""
             ' Needs at least 19 characters. The 24-character line gives positions 4..18, right
             ' after the "UHDX" prefix.
-            j = cadena.Substring(4, 15).Trim '14 caracteres de numero de microchip
+            chip = cadena.Substring(4, 15).Trim '14 caracteres de numero de microchip
             If Me.EnviarDatosMenuItem.Checked Then
-                System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter
+                System.Windows.Forms.SendKeys.Send(chip & Chr(13)) ' enter
 
                 ' Waits by pumping messages, so the UI and further serial data passed through
                 ' Invoke keep being handled before this returns.
                 espera(1) 'esperar un segundo
             End If
             If Me.TSNotificacion_chip.Checked Then
-                Call notificacion_chipleido(j)
+                Call notificacion_chipleido(chip)
             End If
         End If
 
     End Sub
     Private Sub escribe_grid_simple_v8_FDX(ByVal cadena As String)
-        Dim j As String
+        Dim chip As String
         If Me.TS23.Checked Then 'si utiliza los 23 digitos
 
             Try
@@ -444,25 +444,25 @@ Public Class Form1
                 ' On a 25-character line, Substring(5, 23) needs 28 characters and throws. The
                 ' Catch then takes the 15 characters at 5..19, e.g. "999002013082003" from the
                 ' sample line.
-                j = cadena.Substring(5, 23).Trim 'Con codigo de pais
+                chip = cadena.Substring(5, 23).Trim 'Con codigo de pais
             Catch ex As Exception
 
-                j = cadena.Substring(5, 15).Trim '14 caracteres de numero de microchip
+                chip = cadena.Substring(5, 15).Trim '14 caracteres de numero de microchip
             End Try
         Else
-            j = cadena.Substring(5, 15).Trim '14 caracteres de numero de microchip
+            chip = cadena.Substring(5, 15).Trim '14 caracteres de numero de microchip
         End If
         If Me.EnviarDatosMenuItem.Checked Then
-            System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter'
+            System.Windows.Forms.SendKeys.Send(chip & Chr(13)) ' enter'
         End If
         If Me.TSNotificacion_chip.Checked Then
-            Call notificacion_chipleido(j)
+            Call notificacion_chipleido(chip)
         End If
 
     End Sub
 
     Private Sub escribe_grid_memoria_caballos_V8(ByVal cadena As String)
-        Dim j As String = ""
+        Dim chip As String = ""
         If cadena.StartsWith("0001*") Then
             If Me.TSNotificacion_chip.Checked Then
                 Call notificacion_memoria()
@@ -471,63 +471,63 @@ Public Class Form1
 
         ' On the 30-character sample line, index 10 skips "0001*UFDXB", so the 15 characters taken
         ' are the numeric code.
-        j = cadena.Substring(10, 15).Trim '14 caracteres de numero de microchip
+        chip = cadena.Substring(10, 15).Trim '14 caracteres de numero de microchip
         If Me.EnviarDatosMenuItem.Checked Then
-            System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter
+            System.Windows.Forms.SendKeys.Send(chip & Chr(13)) ' enter
         End If
 
     End Sub
     Private Sub escribe_grid_simple_caballos(ByVal cadena As String)
-        Dim j As String
+        Dim chip As String
         If Me.TS23.Checked Then 'si utiliza los 23 digitos
 
-            j = cadena.Substring(5, 23).Trim 'Con codigo de pais
+            chip = cadena.Substring(5, 23).Trim 'Con codigo de pais
         Else
             ' Positions 13..27 are the last 15 of the 23 characters taken at 5..27 in the other
             ' branch, so both branches end at the same place.
-            j = cadena.Substring(13, 15).Trim '14 caracteres de numero de microchip
+            chip = cadena.Substring(13, 15).Trim '14 caracteres de numero de microchip
         End If
         If Me.EnviarDatosMenuItem.Checked Then
-            System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter'
+            System.Windows.Forms.SendKeys.Send(chip & Chr(13)) ' enter'
         End If
         If Me.TSNotificacion_chip.Checked Then
-            Call notificacion_chipleido(j)
+            Call notificacion_chipleido(chip)
         End If
 
     End Sub
 
     Private Sub escribe_grid_memoria_hdx(ByVal cadena As String)
-        Dim j As String = ""
+        Dim chip As String = ""
         ' The notice needs both the "0001*" prefix and the notification option. The code is sent
         ' either way, as long as sending is on.
         If cadena.StartsWith("0001*") And Me.TSNotificacion_chip.Checked Then
             Call notificacion_memoria()
         End If
 
-        j = cadena.Substring(9, 15).Trim '14 caracteres de numero de microchip
+        chip = cadena.Substring(9, 15).Trim '14 caracteres de numero de microchip
         If Me.EnviarDatosMenuItem.Checked Then
-            System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter
+            System.Windows.Forms.SendKeys.Send(chip & Chr(13)) ' enter
         End If
 
     End Sub
 
     Private Sub escribe_grid_memoria_caballos(ByVal cadena As String)
-        Dim j As String = ""
+        Dim chip As String = ""
         If cadena.StartsWith("0001*") Then
             If Me.TSNotificacion_chip.Checked Then
                 Call notificacion_memoria()
             End If
         End If
-        j = cadena.Substring(10, 23).Trim 'Con codigo de pais
+        chip = cadena.Substring(10, 23).Trim 'Con codigo de pais
 
         If Not Me.EnviarDatosMenuItem.Checked Then
             ' el envio de datos esta desactivado
         ElseIf Not Me.TS23.Checked Then 'si no utiliza los 23 digitos
             ' 8 + 15 = 23, so this keeps the last 15 characters of the 23-character code.
-            j = j.Substring(8, 15) 'ultimos 15 digitos
-            System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter
+            chip = chip.Substring(8, 15) 'ultimos 15 digitos
+            System.Windows.Forms.SendKeys.Send(chip & Chr(13)) ' enter
         Else
-            System.Windows.Forms.SendKeys.Send(j & Chr(13)) ' enter
+            System.Windows.Forms.SendKeys.Send(chip & Chr(13)) ' enter
         End If
 
     End Sub
